@@ -1,5 +1,6 @@
 Imports System.Net
 Imports System.Net.Http
+Imports System.Text.RegularExpressions
 Imports Npgsql
 Imports Xunit
 
@@ -37,6 +38,11 @@ Public Class PrintRoomAllotmentTests
         Return client.GetStringAsync(Site & "/IP/PrintRoomAllotment.aspx?" & query).Result
     End Function
 
+    ' The booking dates of the printed rows, in their order.
+    Private Shared Function BookingDates(page As String) As String()
+        Return Regex.Matches(page, ">(\d\d/\d\d/\d{4})</td>").Cast(Of Match).Select(Function(m) m.Groups(1).Value).ToArray()
+    End Function
+
     <Fact>
     Public Sub PrintsEachDoctorsBookingsUnderTheHeading()
         Dim page = SignedIn().Print("docode=&fdate=01/01/1990&tdate=03/01/1990&stat=&Page=")
@@ -46,5 +52,48 @@ Public Class PrintRoomAllotmentTests
         Assert.Matches("Dr.Test Alpha</td></tr>\s*<tr>\s*<td[^>]*>Test Suite</td>\s*<td[^>]*>TP1</td>\s*<td[^>]*>Mr. Ravi Kumar</td>\s*<td[^>]*>01/01/1990</td>\s*<td[^>]*><input[^>]*/>\s*Carry Forward", page)
         Assert.Matches("Mrs. Mary Jones</td>\s*<td[^>]*>02/01/1990</td>\s*<td[^>]*><input[^>]*/>\s*Allotted", page)
         Assert.Matches("Dr.Test Beta</td></tr>\s*<tr>\s*<td[^>]*>Test Suite</td>\s*<td[^>]*>TP2</td>\s*<td[^>]*>Mrs. Mary Jones</td>\s*<td[^>]*>03/01/1990</td>\s*<td[^>]*><input[^>]*/>\s*Cancelled", page)
+    End Sub
+
+    <Fact>
+    Public Sub SendsARequestWithNoSessionToTheSignIn()
+        Dim response = client.GetAsync(Site & "/IP/PrintRoomAllotment.aspx?fdate=01/01/1990").Result
+        Assert.Equal(HttpStatusCode.Found, response.StatusCode)
+        Assert.Equal("/Login.aspx?ReturnUrl=%2fIP%2fPrintRoomAllotment.aspx%3ffdate%3d01%2f01%2f1990", response.Headers.Location.OriginalString)
+    End Sub
+
+    <Fact>
+    Public Sub CloseButtonGoesBackWhenPageIsGivenElseClosesTheWindow()
+        Dim page = SignedIn().Print("fdate=01/01/1990&tdate=03/01/1990&Page=a'b")
+        Assert.Contains("<input type=""button"" id=""btnDialogClose""", page)
+        Assert.Matches("if \('a\\u0027b' != ''\) \{\s*history\.back\(\);\s*\} else \{\s*window\.close\(\);", page)
+    End Sub
+
+    <Fact>
+    Public Sub StringResourceLandsWhereThePageExpectsIt()
+        Dim page = SignedIn().Print("fdate=01/01/1990&tdate=03/01/1990&Page=")
+        Assert.Matches("\}\);\s*\}\);\s*</script>\s*</head>", page)
+        Assert.Matches("<form(?s:.)*<span id=""spTitle""></span></div>\s*<input[^>]*btnDialogClose[^>]*>\s*<div>\s*<div id=""PrintAreaDiv""(?s:.)*Dr.Test Alpha(?s:.)*</div>\s*</div>\s*</div>\s*</form>", page)
+    End Sub
+
+    <Fact>
+    Public Sub GetDataFiltersByDoctorStatusAndBothEndsOfThePeriod()
+        SignedIn()
+        Assert.Equal({"01/01/1990", "02/01/1990", "03/01/1990"}, BookingDates(Print("docode=&fdate=01/01/1990&tdate=03/01/1990&stat=")))
+        Assert.Equal({"03/01/1990", "04/01/1990"}, BookingDates(Print("docode=T2&fdate=31/12/1989&tdate=04/01/1990&stat=")))
+        Assert.Equal({"31/12/1989", "02/01/1990", "04/01/1990"}, BookingDates(Print("docode=&fdate=31/12/1989&tdate=04/01/1990&stat=A")))
+        Assert.Equal({"02/01/1990"}, BookingDates(Print("docode=T1&fdate=02/01/1990&tdate=04/01/1990&stat=A")))
+    End Sub
+
+    <Fact>
+    Public Sub PrintsNoResultForAPeriodWithNoBookings()
+        Assert.Contains("No Result", SignedIn().Print("fdate=01/01/1980&tdate=31/12/1980"))
+    End Sub
+
+    <Fact>
+    Public Sub BadOrMissingDateLeavesTheDateUnsetAndPrintsNoRows()
+        Dim page = SignedIn().Print("fdate=01/01/1990&tdate=1990-01-03")
+        Assert.Contains("Period: 01/01/1990 to 01/01/0001", page)
+        Assert.Contains("No Result", page)
+        Assert.Contains("Period: 01/01/0001 to 01/01/0001", SignedIn().Print(""))
     End Sub
 End Class
