@@ -91,15 +91,15 @@ Partial Class IP_PrintRoomAllotment
                 sbPrint.AppendLine("<th width='20%' style='text-align:left; padding-left: 5px'>Status</th>")
                 sbPrint.AppendLine("</tr></thead><tbody>")
                 For Each r As DataRow In Distinctdata.Rows
-                    sbPrint.AppendLine("<tr style='background:rgb(244, 244, 253)'><td style='font-weight:bold' colspan='6'>Dr." & StrConv(r("DOC_NAME"), VbStrConv.ProperCase) & "</td></tr>")
+                    sbPrint.AppendLine("<tr style='background:rgb(244, 244, 253)'><td style='font-weight:bold' colspan='6'>Dr." & HttpUtility.HtmlEncode(StrConv(r("DOC_NAME"), VbStrConv.ProperCase)) & "</td></tr>")
                     For Each r1 As DataRow In data.Rows
                         If r1("DOC_NAME") = r("DOC_NAME") Then
                             sbPrint.AppendLine("<tr>")
-                            sbPrint.AppendLine(" <td style='width: 10%; padding-left:1%'>" & r1("RTC_DESC") & "</td>")
-                            sbPrint.AppendLine(" <td style='width: 20%; padding-left:1%'>" & r1("PT_NO") & "</td>")
-                            sbPrint.AppendLine(" <td style='width: 20%; padding-left:1%'>" & r1("sacalias").ToString.Replace(".", "") & ". " & StrConv(CStr(r1("PTC_PTNAME")), VbStrConv.ProperCase) & "</td>")
+                            sbPrint.AppendLine(" <td style='width: 10%; padding-left:1%'>" & HttpUtility.HtmlEncode(r1("RTC_DESC")) & "</td>")
+                            sbPrint.AppendLine(" <td style='width: 20%; padding-left:1%'>" & HttpUtility.HtmlEncode(r1("PT_NO")) & "</td>")
+                            sbPrint.AppendLine(" <td style='width: 20%; padding-left:1%'>" & HttpUtility.HtmlEncode(r1("sacalias").ToString.Replace(".", "") & ". " & StrConv(CStr(r1("PTC_PTNAME")), VbStrConv.ProperCase)) & "</td>")
                             sbPrint.AppendLine(" <td style='width: 10%; padding-left:1%'>" & CDate(r1("BKD_DATE")).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) + "</td>")
-                            sbPrint.AppendLine(" <td style='width: 20%; padding-left:1%'><input type='hidden' runat='server' class='bkslno' value='" & r1("BK_SLNO") & "'/>")
+                            sbPrint.AppendLine(" <td style='width: 20%; padding-left:1%'><input type='hidden' runat='server' class='bkslno' value='" & HttpUtility.HtmlEncode(r1("BK_SLNO")) & "'/>")
                             If r1("BKC_CANCEL") = "F" Then
                                 sbPrint.AppendLine("Carry Forward")
                             End If

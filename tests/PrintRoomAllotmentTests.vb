@@ -16,7 +16,7 @@ Public Class PrintRoomAllotmentTests
             Using command As New NpgsqlCommand(
                 "INSERT INTO hospital (hospital_name, hospital_address, hospital_phone) SELECT 'Test Hospital', '1 Test Road', '555-0100' WHERE NOT EXISTS (SELECT 1 FROM hospital);
                  INSERT INTO doctor VALUES ('T1', 'TEST ALPHA'), ('T2', 'TEST BETA') ON CONFLICT DO NOTHING;
-                 INSERT INTO room_type VALUES ('TR', 'Test Suite') ON CONFLICT DO NOTHING;
+                 INSERT INTO room_type VALUES ('TR', 'Test Suite <AC>') ON CONFLICT (rtc_code) DO UPDATE SET rtc_desc = EXCLUDED.rtc_desc;
                  INSERT INTO salutation VALUES ('TM', 'Mr.'), ('TS', 'Mrs') ON CONFLICT DO NOTHING;
                  INSERT INTO patient VALUES ('TP1', 'TM', 'ravi kumar'), ('TP2', 'TS', 'mary jones') ON CONFLICT DO NOTHING;
                  DELETE FROM room_booking WHERE doc_code IN ('T1', 'T2');
@@ -49,9 +49,9 @@ Public Class PrintRoomAllotmentTests
         Assert.Contains("<h2>" & hospitalName & "</h2>", page)
         Assert.Contains("Counter: Front Desk", page)
         Assert.Contains("Period: 01/01/1990 to 03/01/1990", page)
-        Assert.Matches("Dr.Test Alpha</td></tr>\s*<tr>\s*<td[^>]*>Test Suite</td>\s*<td[^>]*>TP1</td>\s*<td[^>]*>Mr. Ravi Kumar</td>\s*<td[^>]*>01/01/1990</td>\s*<td[^>]*><input[^>]*/>\s*Carry Forward", page)
+        Assert.Matches("Dr.Test Alpha</td></tr>\s*<tr>\s*<td[^>]*>Test Suite &lt;AC&gt;</td>\s*<td[^>]*>TP1</td>\s*<td[^>]*>Mr. Ravi Kumar</td>\s*<td[^>]*>01/01/1990</td>\s*<td[^>]*><input[^>]*/>\s*Carry Forward", page)
         Assert.Matches("Mrs. Mary Jones</td>\s*<td[^>]*>02/01/1990</td>\s*<td[^>]*><input[^>]*/>\s*Allotted", page)
-        Assert.Matches("Dr.Test Beta</td></tr>\s*<tr>\s*<td[^>]*>Test Suite</td>\s*<td[^>]*>TP2</td>\s*<td[^>]*>Mrs. Mary Jones</td>\s*<td[^>]*>03/01/1990</td>\s*<td[^>]*><input[^>]*/>\s*Cancelled", page)
+        Assert.Matches("Dr.Test Beta</td></tr>\s*<tr>\s*<td[^>]*>Test Suite &lt;AC&gt;</td>\s*<td[^>]*>TP2</td>\s*<td[^>]*>Mrs. Mary Jones</td>\s*<td[^>]*>03/01/1990</td>\s*<td[^>]*><input[^>]*/>\s*Cancelled", page)
     End Sub
 
     <Fact>

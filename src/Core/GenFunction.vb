@@ -13,10 +13,10 @@ Namespace Cylaza.Sysatro.CAS.Core
             Return True
         End Function
 
-        ' Fills the template's hospital placeholders from the first hospital row.
+        ' Fills the template's hospital placeholders from the first hospital row, HTML-encoded.
         Public Sub HospitalInformation(ByRef html As String, ByVal branch As String)
             Dim hospital As HospitalDto = New HospitalBLL().Retrieve(New Criteria).First()
-            html = html.Replace("[hospitalname]", hospital.HospitalName).Replace("[hospitaladdress]", hospital.HospitalAddress).Replace("[hospitalphone]", hospital.HospitalPhone)
+            html = html.Replace("[hospitalname]", HttpUtility.HtmlEncode(hospital.HospitalName)).Replace("[hospitaladdress]", HttpUtility.HtmlEncode(hospital.HospitalAddress)).Replace("[hospitalphone]", HttpUtility.HtmlEncode(hospital.HospitalPhone))
         End Sub
 
         Public Sub AddToLogFile(ByVal message As String, ByVal ex As Exception, ByVal userName As String, ByVal formName As String)
