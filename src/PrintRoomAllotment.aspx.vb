@@ -109,11 +109,11 @@ Partial Class IP_PrintRoomAllotment
                             If r1("BKC_CANCEL") = "C" Then
                                 sbPrint.AppendLine("Cancelled")
                             End If
-                            sbPrint.AppendLine("</td>")
+                            sbPrint.AppendLine("</td></tr>")
                         End If
                     Next
                 Next
-                sbPrint.AppendLine("</tr></tbody></table>")
+                sbPrint.AppendLine("</tbody></table>")
             Else
                 sbPrint.AppendLine("<div align='center' style='font-weight:bold; font-size:18px; padding:20px'>No Result</div>")
             End If
@@ -121,6 +121,7 @@ Partial Class IP_PrintRoomAllotment
             result = sbPrint.ToString
         Catch ex As Exception
             result = ""
+            genFun.AddToLogFile("Method : " & System.Reflection.MethodInfo.GetCurrentMethod().Name() & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
         Return result
     End Function
